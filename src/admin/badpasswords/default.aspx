@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="default.aspx.vb" Inherits="admin_badpasswords_default" ViewStateEncryptionMode="Always" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="default.aspx.vb" Inherits="admin_badpasswords_default" ViewStateEncryptionMode="Always" %>
 
 <!DOCTYPE html>
 
@@ -108,8 +108,10 @@
             </FilterMenu>
     </telerik:RadGrid>
     <div style="margin-top: 8px;">
+    <asp:TextBox ID="BadPasswordTextBox" runat="server" />
     <asp:LinkButton ID="AddButton" runat="server" CssClass="stLink" 
         CausesValidation="false" ToolTip="Add a new Bad Password">Add</asp:LinkButton>&nbsp;|&nbsp;
+    <asp:FileUpload ID="ImportFileUpload" runat="server" />
     <asp:LinkButton ID="ImportButton" runat="server" CssClass="stLink" CausesValidation="False">Import</asp:LinkButton>&nbsp;|&nbsp;
     <asp:LinkButton ID="ExportButton" runat="server" CssClass="stLink" CausesValidation="False">Export</asp:LinkButton>&nbsp;|&nbsp;
     <div ID="GridActions" runat="server" style="display:inline;">
