@@ -129,8 +129,9 @@ Public Class RadGrid
         If AllowFilteringByColumn Then
             writer.Write("<tr>")
             For Each column In Shown()
+                Dim name = FilterName(column)
                 writer.Write("<th>")
-                If FilterName(column) IsNot Nothing Then writer.Write("<input name=""{0}"" value=""{1}"" onchange=""{2}"" />", FilterName(column), HttpUtility.HtmlAttributeEncode(Page.Request.Form(FilterName(column))), Page.ClientScript.GetPostBackEventReference(Me, "Page$0"))
+                If name IsNot Nothing Then writer.Write("<input name=""{0}"" value=""{1}"" onchange=""{2}"" />", name, HttpUtility.HtmlAttributeEncode(Page.Request.Form(name)), Page.ClientScript.GetPostBackEventReference(Me, "Page$0"))
                 writer.Write("</th>")
             Next
             writer.Write("</tr>")
