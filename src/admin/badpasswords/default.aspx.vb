@@ -8,15 +8,16 @@ Partial Public Class admin_badpasswords_default
     Protected WithEvents ImportButton As LinkButton
     Protected WithEvents ExportButton As LinkButton
     Protected WithEvents GridActionsComboBox As RadComboBox
+    Const DataFile As String = "~/App_Data/BadPasswords.xml"
 
     Private Function LoadBadPasswords() As DataTable
         Dim data As New DataSet
-        data.ReadXml(Server.MapPath("~/App_Data/BadPasswords.xml"))
+        data.ReadXml(Server.MapPath(DataFile))
         Return data.Tables(0)
     End Function
 
     Private Sub SaveBadPasswords(table As DataTable)
-        table.DataSet.WriteXml(Server.MapPath("~/App_Data/BadPasswords.xml"), XmlWriteMode.WriteSchema)
+        table.DataSet.WriteXml(Server.MapPath(DataFile), XmlWriteMode.WriteSchema)
         RadGrid1.Rebind()
     End Sub
 
